@@ -11,7 +11,7 @@ Public Class LicenseInfo
   ''' </summary>
   Const PURCHASE_URL As String = "www.ralvonex.com/Pages/ShowReminders.aspx"
 
-  Dim logger As NLog.Logger
+  Dim logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger()
   Dim ptGBTrial As Point
   Dim ptGBLicenseTrialPosition As Point
   Dim ptGBLicenseNoTrialPosition As Point
@@ -39,9 +39,15 @@ Public Class LicenseInfo
 
       Me.Text = ThisAddIn.rmStringMsgs.GetString("LicenseInfo_DialogTitle")
 
+      ' The designer places the trial box above the licence box; without the trial box, the
+      ' licence box takes its place.
+      ptGBTrial = Me.gbTrial.Location
+      ptGBLicenseTrialPosition = Me.gbLicenseDetails.Location
+      ptGBLicenseNoTrialPosition = Me.gbTrial.Location
+
       ' Check the current license status
       Select Case ThisAddIn.iLicenseStatus
-        Case LicenseFunctions.INT_LICENSE_TRIAL
+        Case LicenseFunctions.enumLicenseStatuses.VALID_TRIAL
           Me.gbTrial.Visible = True
           Me.gbTrial.Text = ThisAddIn.rmStringMsgs.GetString("LicenseInfo_TrialLabel")
           ' The trial text resource is a format string; {0} receives the days left, counted from
@@ -53,7 +59,7 @@ Public Class LicenseInfo
 
         ' Expired trials keep the trial layout and the Register button, so a key can still be
         ' entered.
-        Case LicenseFunctions.INT_LICENSE_TRIAL_EXPIRED
+        Case LicenseFunctions.enumLicenseStatuses.TRIAL_EXPIRED
           Me.gbTrial.Visible = True
           Me.gbTrial.Text = ThisAddIn.rmStringMsgs.GetString("LicenseInfo_TrialLabel_Expired")
           Me.llPurchaseNow.Text = ThisAddIn.rmStringMsgs.GetString("LicenseInfo_TrialText_Expired")
@@ -63,7 +69,7 @@ Public Class LicenseInfo
 
         ' Register is hidden, so the stored details shown here cannot be resubmitted from this
         ' form.
-        Case LicenseFunctions.INT_LICENSE_OFFICIAL
+        Case LicenseFunctions.enumLicenseStatuses.VALID_LICENSE
           Me.gbTrial.Visible = False
           Me.gbLicenseDetails.Location = ptGBLicenseNoTrialPosition
           Me.txtEmailAddress.Text = ThisAddIn.stLicenseDetails.sEmailAddress
@@ -99,11 +105,11 @@ Public Class LicenseInfo
     Else
       ' Check the registration key entered to see if it is valid
       Dim licFunctions As New QuariRex.LicenseFunctions
-      ' Only INT_LICENSEVALIDATION_NOERRORS counts as valid; every other return value is reported
+      ' Only enumValidationStatus.VALID_LICENSE counts as valid; every other return value is reported
       ' as invalid.
       iReturnValue = licFunctions.ValidateLicense(Me.txtEmailAddress.Text, Me.txtRegistrationKey.Text)
 
-      If (iReturnValue = LicenseFunctions.INT_LICENSEVALIDATION_NOERRORS) Then
+      If (iReturnValue = LicenseFunctions.enumValidationStatus.VALID_LICENSE) Then
         ' License entered is valid
         ' Store the registration information in the registry
         Dim stLicense As New QuariRex.LicenseDetails
@@ -112,13 +118,13 @@ Public Class LicenseInfo
         ThisAddIn.stLicenseDetails.sEmailAddress = Me.txtEmailAddress.Text
         ThisAddIn.stLicenseDetails.sRegistrationKey = Me.txtRegistrationKey.Text
 
-        If stLicense.WriteLicenseDetails("ShowReminders", QuariRex.LicenseDetails.enumLicenseVersion.OutlookAddIn, ThisAddIn.stLicenseDetails) = True Then
+        If stLicense.WriteLicenseDetails("ShowReminders", QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION, ThisAddIn.stLicenseDetails) = True Then
 
           ' Set the license state to licensed (not trial)
           MsgBox(ThisAddIn.rmStringMsgs.GetString("LicenseInfo_SuccessfulRegistration"), vbOKOnly, ThisAddIn.rmStringMsgs.GetString("ShowReminders_MessageBoxTitle"))
           ' Status changes only after a successful write, and the form switches to the layout Load
           ' uses for a registered licence.
-          ThisAddIn.iLicenseStatus = LicenseFunctions.INT_LICENSE_OFFICIAL
+          ThisAddIn.iLicenseStatus = LicenseFunctions.enumLicenseStatuses.VALID_LICENSE
           gbTrial.Visible = False
           gbLicenseDetails.Location = ptGBLicenseNoTrialPosition
           Me.txtEmailAddress.Text = ThisAddIn.stLicenseDetails.sEmailAddress

@@ -154,7 +154,7 @@ Partial Public NotInheritable Class ThisAddIn
     Dim logger As NLog.Logger = NLog.LogManager.GetCurrentClassLogger()
 
     Private Sub ThisAddIn_Startup() Handles Me.Startup
-        logger.Trace("STARTING ADDIN STARTUP. gbEnterprise value: " & gbEnterprise.ToString() & "; LICENSE_TYPE: " & QuariRex.LicenseDetails.enumLicenseVersion.eStandard.ToString())
+        logger.Trace("STARTING ADDIN STARTUP. gbEnterprise value: " & gbEnterprise.ToString() & "; LICENSE_TYPE: " & QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION.ToString())
 
         ' Reminders are hooked before the licence check, so a failure inside the Try below still
         ' leaves ReminderFire handled. The status then keeps its previous value.
@@ -169,11 +169,11 @@ Partial Public NotInheritable Class ThisAddIn
             ' If no stored details are found, the status comes from the empty local stLicense;
             ' otherwise it comes from the stored details. Both calls use the trial status and
             ' iTrialDaysDuration.
-            If objLicenseDetails.GetLicenseDetails(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.eStandard, stLicenseDetails) = False Then
+            If objLicenseDetails.GetLicenseDetails(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION, stLicenseDetails) = False Then
                 logger.Trace("License details not found. Setting stLicenseDetails to nothing")
-                iLicenseStatus = objLicenseFunctions.GetLicenseStatus(QuariRex.LicenseFunctions.enumLicenseStatuses.LICENSE_TRIAL, stLicense, iTrialDaysDuration)
+                iLicenseStatus = objLicenseFunctions.GetLicenseStatus(QuariRex.LicenseFunctions.enumLicenseStatuses.VALID_TRIAL, stLicense, iTrialDaysDuration)
             Else
-                iLicenseStatus = objLicenseFunctions.GetLicenseStatus(QuariRex.LicenseFunctions.enumLicenseStatuses.LICENSE_TRIAL, stLicenseDetails, iTrialDaysDuration)
+                iLicenseStatus = objLicenseFunctions.GetLicenseStatus(QuariRex.LicenseFunctions.enumLicenseStatuses.VALID_TRIAL, stLicenseDetails, iTrialDaysDuration)
             End If
             ' iLicenseStatus is read later by the ribbon button and by every ReminderFire.
             logger.Trace("iLicenseStatus set to: " & iLicenseStatus)
@@ -238,7 +238,7 @@ Partial Public NotInheritable Class ThisAddIn
                     If bPopUpShow Then
 
 
-                        Dim myDateInstalled As String = objLicenseDetails.GetPopUpShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.eStandard)
+                        Dim myDateInstalled As String = objLicenseDetails.GetPopUpShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION)
                         ' An empty date takes the first-time branch: the expiry message and dialog
                         ' are shown, then a date is written, so the next fire goes to the interval
                         ' branch.
@@ -249,7 +249,7 @@ Partial Public NotInheritable Class ThisAddIn
 
                             Dim frm As New LicenseInfo
                             frm.ShowDialog()
-                            objLicenseDetails.WriteReminderShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.eStandard)
+                            objLicenseDetails.WriteReminderShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION)
 
                             logger.Error("Trial expired. Warning and Pop up shown")
 
@@ -270,7 +270,7 @@ Partial Public NotInheritable Class ThisAddIn
 
                                     Dim frm As New LicenseInfo
                                     frm.ShowDialog()
-                                    objLicenseDetails.WriteReminderShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.eStandard)
+                                    objLicenseDetails.WriteReminderShownDate(APPNAME, QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION)
 
                                     logger.Error("Trial expired. Pop up shown")
 

@@ -144,9 +144,9 @@ Namespace My.Resources
             End Get
         End Property
         
-        Friend Shared ReadOnly Property SageLampShowReminder_MessageBoxTitle() As String
+        Friend Shared ReadOnly Property ShowReminders_MessageBoxTitle() As String
             Get
-                Return ResourceManager.GetString("SageLampShowReminder_MessageBoxTitle", resourceCulture)
+                Return ResourceManager.GetString("ShowReminders_MessageBoxTitle", resourceCulture)
             End Get
         End Property
     End Class
