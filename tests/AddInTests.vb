@@ -13,6 +13,8 @@ Public Class AddInTests
     Private Shared ReadOnly outlook As New Lazy(Of OutlookHost.MainWindow)(AddressOf StartOutlook)
 
     Private Shared Function StartOutlook() As OutlookHost.MainWindow
+        ' A fresh install: the trial counts from the date of the folder that holds the add-in.
+        IO.Directory.SetLastWriteTime(AppDomain.CurrentDomain.BaseDirectory, Now)
         Dim started As New Threading.ManualResetEventSlim
         Dim window As OutlookHost.MainWindow = Nothing
         Dim failure As Exception = Nothing
@@ -87,15 +89,15 @@ Public Class AddInTests
     <InlineData(Status.VALID_TRIAL, "Trial Period", "14 days left")>
     <InlineData(Status.TRIAL_EXPIRED, "Trial Period Expired", "Your trial has expired")>
     <InlineData(Status.VALID_LICENSE, Nothing, Nothing)>
-    Public Sub LicenseInfoShowsTheStatusWithItsBoxesWhereTheDesignerPutsThem(ByVal status As Status, ByVal trialTitle As String, ByVal trialText As String)
+    Public Sub LicenseInfoShowsTheStatusWithItsBoxesWhereTheDesignerPutsThem(ByVal licenseStatus As Status, ByVal trialTitle As String, ByVal trialText As String)
         OnUi(Sub()
-                 ThisAddIn.iLicenseStatus = status
+                 ThisAddIn.iLicenseStatus = licenseStatus
                  ThisAddIn.stLicenseDetails = New QuariRex.LicenseDetails.License With {.sEmailAddress = "user@example.com", .sRegistrationKey = "stored key"}
                  Try
                      Using form As New LicenseInfo
                          form.Show()
                          Dim trial = Find(form, "gbTrial"), licence = Find(form, "gbLicenseDetails")
-                         If status = status.VALID_LICENSE Then
+                         If licenseStatus = Status.VALID_LICENSE Then
                              Assert.False(trial.Visible)
                              Assert.Equal(trial.Location, licence.Location)
                              Assert.Equal("user@example.com", Find(form, "txtEmailAddress").Text)
@@ -110,7 +112,7 @@ Public Class AddInTests
                          End If
                      End Using
                  Finally
-                     ThisAddIn.iLicenseStatus = status.VALID_TRIAL
+                     ThisAddIn.iLicenseStatus = Status.VALID_TRIAL
                  End Try
              End Sub)
     End Sub

@@ -28,8 +28,8 @@ Namespace Global.Microsoft.Office.Interop.Outlook
         End Sub
 
         ''' <summary>
-        ''' Makes a reminder come due now: the Reminder window lists it, left behind the other
-        ''' windows, as Outlook often leaves it, and ReminderFire is raised.
+        ''' Makes a reminder come due now: the Reminder window lists it, left behind the window in
+        ''' front, as Outlook often leaves it, and ReminderFire is raised.
         ''' </summary>
         Friend Sub Remind(ByVal subject As String, ByVal front As Windows.Forms.Form)
             list.Items.Add(subject)
