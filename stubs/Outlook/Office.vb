@@ -55,17 +55,12 @@ Namespace Global.Microsoft.Office.Tools.Ribbon
     End Class
 
     Public MustInherit Class RibbonCollectionBase
-        Private ReadOnly contexts As New Dictionary(Of Object, Object)
-
         Protected Sub New(ByVal factory As RibbonFactory)
         End Sub
 
-        ''' <summary>One collection of the same type for each Outlook window.</summary>
+        ''' <summary>The ribbons of one Outlook window, in a collection of the same type.</summary>
         Protected Function GetRibbonContextCollection(Of T As RibbonCollectionBase)(ByVal context As Object) As T
-            If Not contexts.ContainsKey(context) Then
-                contexts(context) = Activator.CreateInstance(GetType(T), Global.System.Reflection.BindingFlags.Instance Or Global.System.Reflection.BindingFlags.Public Or Global.System.Reflection.BindingFlags.NonPublic, Nothing, New Object() {New RibbonFactory}, Nothing)
-            End If
-            Return CType(contexts(context), T)
+            Return CType(Activator.CreateInstance(GetType(T), Global.System.Reflection.BindingFlags.Instance Or Global.System.Reflection.BindingFlags.NonPublic, Nothing, New Object() {New RibbonFactory}, Nothing), T)
         End Function
     End Class
 End Namespace
