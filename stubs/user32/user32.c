@@ -62,7 +62,8 @@ intptr_t FindWindow(const char *class_name, const char *window_name)
     return (intptr_t)find_named(dpy, DefaultRootWindow(dpy), window_name);
 }
 
-/* Only the z-order: HWND_TOPMOST raises the window above the others; position and size stay. */
+/* Only the z-order: HWND_TOPMOST raises the window above the others; position and size stay.
+ * XSync returns once the X server has done it, so whoever looks next sees the new order. */
 int SetWindowPos(intptr_t hwnd, intptr_t insert_after, int x, int y, int cx, int cy, unsigned int flags)
 {
     Display *dpy = display();
@@ -71,7 +72,7 @@ int SetWindowPos(intptr_t hwnd, intptr_t insert_after, int x, int y, int cx, int
         return 0;
     if (insert_after == -1)
         XRaiseWindow(dpy, top_level(dpy, (Window)hwnd));
-    XFlush(dpy);
+    XSync(dpy, False);
     return 1;
 }
 
@@ -82,6 +83,6 @@ int ShowWindow(intptr_t hwnd, int cmd)
         return 0;
     if (cmd == SW_RESTORE)
         XMapRaised(dpy, top_level(dpy, (Window)hwnd));
-    XFlush(dpy);
+    XSync(dpy, False);
     return 1;
 }
