@@ -157,15 +157,22 @@ Public Class AddInTests
     <Fact>
     Public Sub EachReminderThatComesDueBringsTheReminderWindowToTheFront()
         Dim handle = GetType(ThisAddIn).GetField("target_hwnd", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
-        For Each subject In {"Team meeting", "Dentist"}
-            Assert.Empty(OnUi(Sub()
-                                  outlook.Value.Subject.Text = subject
-                                  outlook.Value.RemindNow()
-                              End Sub))
-            Dim reminderWindow = CInt(handle.GetValue(outlook.Value.AddIn))
-            Assert.NotEqual(0, reminderWindow)
-            Assert.Equal(reminderWindow, FrontWindow())
-        Next
+        ' Closing the Reminder window dismisses it; Outlook makes a new one after the next ReminderFire.
+        Dim dismiss = Sub() OnUi(Sub() Application.OpenForms.Cast(Of Form)().FirstOrDefault(Function(f) f.Text = "Reminder")?.Close())
+        Dim remind = Sub(subject As String)
+                         Assert.Empty(OnUi(Sub()
+                                               outlook.Value.Subject.Text = subject
+                                               outlook.Value.RemindNow()
+                                           End Sub))
+                         Dim reminderWindow = CInt(handle.GetValue(outlook.Value.AddIn))
+                         Assert.NotEqual(0, reminderWindow)
+                         Assert.Equal(reminderWindow, FrontWindow())
+                     End Sub
+        dismiss()
+        remind("Team meeting")
+        remind("Dentist")
+        dismiss()
+        remind("Call back")
     End Sub
 
     <Fact>

@@ -35,6 +35,10 @@ Partial Public NotInheritable Class ThisAddIn
     End Function
 
     <Global.System.Runtime.InteropServices.DllImport("user32.dll")>
+    Private Shared Function IsWindow(ByVal hWnd As IntPtr) As Boolean
+    End Function
+
+    <Global.System.Runtime.InteropServices.DllImport("user32.dll")>
     Private Shared Function SetWindowPos(ByVal hWnd As IntPtr, ByVal hWndInsertAfter As IntPtr, ByVal X As Integer, ByVal Y As Integer, ByVal cx As Integer, ByVal cy As Integer, ByVal uFlags As SetWindowPosFlags) As Boolean
     End Function
 

@@ -198,9 +198,10 @@ Partial Public NotInheritable Class ThisAddIn
                 logger.Trace("Valid License. Reminder type is: " & ReminderObject.GetType().ToString())
                 If ReminderObject.IsVisible() Then
                     logger.Trace("Reminder object is visible")
-                    ' A handle found on an earlier fire is reused. The UCase makes the "REMINDER"
+                    ' A handle found on an earlier fire is reused while its window still stands;
+                    ' a dismissed window's is looked up again. The UCase makes the "REMINDER"
                     ' title test case-insensitive.
-                    If target_hwnd > 0 Then
+                    If target_hwnd > 0 AndAlso IsWindow(target_hwnd) Then
                         logger.Trace("Target_HWnd variable has a value. Getting process ID from GetCurrentProcess")
                         Dim CurrProcess As Process = Process.GetCurrentProcess
                         If InStr(UCase(CurrProcess.MainWindowTitle), "REMINDER") > 0 Then
@@ -212,17 +213,23 @@ Partial Public NotInheritable Class ThisAddIn
                             ' 50 values, so only the z-order changes to topmost.
                             SetWindowPos(target_hwnd, HWND_TOPMOST, 10, 10, 50, 50, SetWindowPosFlags.IgnoreMove Or SetWindowPosFlags.IgnoreResize)
                         End If
+                        CurrProcess.Dispose()
                     Else
                         logger.Trace("No TargetHWnd, Finding handle using FindWindow")
                         ' FindWindow is tried up to 101 times for a window titled exactly
                         ' "Reminder". Setting mycounter to 100 ends the loop after the first hit.
                         ' The handle stays in target_hwnd for later fires.
+                        ' Outlook makes the window after ReminderFire, so a miss lets Outlook handle
+                        ' its messages, then waits 50 ms before the next try.
                         For mycounter = 0 To 100
                             target_hwnd = FindWindow(vbNullString, "Reminder")
                             If target_hwnd > 0 Then
                                 logger.Trace("Found window handle. Using SetWindowPos to bring window to the front")
                                 SetWindowPos(target_hwnd, HWND_TOPMOST, 10, 10, 50, 50, SetWindowPosFlags.IgnoreMove Or SetWindowPosFlags.IgnoreResize)
                                 mycounter = 100
+                            Else
+                                Global.System.Windows.Forms.Application.DoEvents()
+                                Threading.Thread.Sleep(50)
                             End If
                         Next
                     End If

@@ -13,32 +13,36 @@ Namespace Global.Microsoft.Office.Interop.Outlook
     Public Class Reminders
         Public Event ReminderFire(ByVal ReminderObject As Reminder)
 
-        ' Placed to overlap the main window but leave its controls free.
-        Private ReadOnly window As New Windows.Forms.Form With {.Text = "Reminder", .ShowInTaskbar = False,
-            .StartPosition = Windows.Forms.FormStartPosition.Manual, .Location = New Drawing.Point(120, 110)}
-        Private ReadOnly list As New Windows.Forms.ListBox With {.Dock = Windows.Forms.DockStyle.Fill}
-
-        Public Sub New()
-            window.Controls.Add(list)
-            ' Closing the window hides it, so the reminders due so far stay listed.
-            AddHandler window.FormClosing, Sub(sender, e)
-                                               e.Cancel = e.CloseReason = Windows.Forms.CloseReason.UserClosing
-                                               If e.Cancel Then window.Hide()
-                                           End Sub
-        End Sub
+        ' Placed to overlap the main window but leave its controls free. Closing it dismisses the
+        ' reminders it lists, and the next one that comes due gets a new window.
+        Private window As Windows.Forms.Form
 
         ''' <summary>
-        ''' Makes a reminder come due now: the Reminder window lists it, left behind the window in
-        ''' front, as Outlook often leaves it, and ReminderFire is raised.
+        ''' Makes a reminder come due now and raises ReminderFire. An open Reminder window lists it,
+        ''' left behind the window in front, as Outlook often leaves it. Else, as in Outlook, a new
+        ''' Reminder window is made after ReminderFire, once messages are handled again.
         ''' </summary>
         Friend Sub Remind(ByVal subject As String, ByVal front As Windows.Forms.Form)
-            list.Items.Add(subject)
+            If window Is Nothing OrElse window.IsDisposed Then
+                front.BeginInvoke(Sub()
+                                      window = New Windows.Forms.Form With {.Text = "Reminder", .ShowInTaskbar = False,
+                                          .StartPosition = Windows.Forms.FormStartPosition.Manual, .Location = New Drawing.Point(120, 110)}
+                                      window.Controls.Add(New Windows.Forms.ListBox With {.Dock = Windows.Forms.DockStyle.Fill})
+                                      List(subject, front)
+                                  End Sub)
+            Else
+                List(subject, front)
+            End If
+            Dim reminder As New Reminder With {.IsVisible = True}
+            RaiseEvent ReminderFire(reminder)
+        End Sub
+
+        Private Sub List(ByVal subject As String, ByVal front As Windows.Forms.Form)
+            CType(window.Controls(0), Windows.Forms.ListBox).Items.Add(subject)
             window.Show()
             Windows.Forms.Application.DoEvents()
             front.BringToFront()
             Windows.Forms.Application.DoEvents()
-            Dim reminder As New Reminder With {.IsVisible = True}
-            RaiseEvent ReminderFire(reminder)
         End Sub
     End Class
 

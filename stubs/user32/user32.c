@@ -1,4 +1,4 @@
-/* Stand-in for Windows' user32.dll over Xlib: the three calls ShowReminders makes.
+/* Stand-in for Windows' user32.dll over Xlib: the four calls ShowReminders makes.
  * Built as libuser32.dll.so, which Mono loads for user32.dll from the calling assembly's folder. */
 #include <X11/Xlib.h>
 #include <stdint.h>
@@ -52,6 +52,29 @@ static Window top_level(Display *dpy, Window w)
     return w;
 }
 
+/* Whether the window is w or lies below it. */
+static int holds(Display *dpy, Window w, Window target)
+{
+    Window root, parent, *children;
+    unsigned int n;
+    int found = w == target;
+
+    if (!found && XQueryTree(dpy, w, &root, &parent, &children, &n)) {
+        for (unsigned int i = 0; i < n && !found; i++)
+            found = holds(dpy, children[i], target);
+        if (children)
+            XFree(children);
+    }
+    return found;
+}
+
+/* A handle whose window is destroyed is no window: the calls below return 0 for it, as on Windows. */
+int IsWindow(intptr_t hwnd)
+{
+    Display *dpy = display();
+    return dpy && hwnd && holds(dpy, DefaultRootWindow(dpy), (Window)hwnd);
+}
+
 /* The class name is ignored: X windows have none that Windows would know. */
 intptr_t FindWindow(const char *class_name, const char *window_name)
 {
@@ -68,7 +91,7 @@ int SetWindowPos(intptr_t hwnd, intptr_t insert_after, int x, int y, int cx, int
 {
     Display *dpy = display();
     (void)x; (void)y; (void)cx; (void)cy; (void)flags;
-    if (!dpy || !hwnd)
+    if (!IsWindow(hwnd))
         return 0;
     if (insert_after == -1)
         XRaiseWindow(dpy, top_level(dpy, (Window)hwnd));
@@ -79,7 +102,7 @@ int SetWindowPos(intptr_t hwnd, intptr_t insert_after, int x, int y, int cx, int
 int ShowWindow(intptr_t hwnd, int cmd)
 {
     Display *dpy = display();
-    if (!dpy || !hwnd)
+    if (!IsWindow(hwnd))
         return 0;
     if (cmd == SW_RESTORE)
         XMapRaised(dpy, top_level(dpy, (Window)hwnd));
