@@ -30,9 +30,6 @@ Public Class LicenseInfo
   ''' A status matching none of the three cases leaves the designer layout unchanged.
   ''' </summary>
   Private Sub LicenseInfo_Load(ByVal sender As System.Object, ByVal e As System.EventArgs) Handles Me.Load
-    Dim iTrialDaysDuration As Long
-    iTrialDaysDuration = 0
-
     Try
 
       Dim lf As New LicenseFunctions()
@@ -112,13 +109,13 @@ Public Class LicenseInfo
       If (iReturnValue = LicenseFunctions.enumValidationStatus.VALID_LICENSE) Then
         ' License entered is valid
         ' Store the registration information in the registry
-        Dim stLicense As New QuariRex.LicenseDetails
+        Dim objLicenseDetails As New QuariRex.LicenseDetails
         ' The shared details change before the write, so they hold the new values even when saving
         ' fails.
         ThisAddIn.stLicenseDetails.sEmailAddress = Me.txtEmailAddress.Text
         ThisAddIn.stLicenseDetails.sRegistrationKey = Me.txtRegistrationKey.Text
 
-        If stLicense.WriteLicenseDetails("ShowReminders", QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION, ThisAddIn.stLicenseDetails) = True Then
+        If objLicenseDetails.WriteLicenseDetails("ShowReminders", QuariRex.LicenseDetails.enumLicenseVersion.RETAIL_VERSION, ThisAddIn.stLicenseDetails) = True Then
 
           ' Set the license state to licensed (not trial)
           MsgBox(ThisAddIn.rmStringMsgs.GetString("LicenseInfo_SuccessfulRegistration"), vbOKOnly, ThisAddIn.rmStringMsgs.GetString("ShowReminders_MessageBoxTitle"))
