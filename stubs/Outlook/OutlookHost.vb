@@ -50,7 +50,7 @@ Public Module OutlookHost
 
         Friend Sub New(ByVal application As Outlook.Application, ByVal addIn As OutlookAddInBase)
             Me.Application = application
-            Me.addIn = addIn
+            Me.AddIn = addIn
             Text = "Outlook"
             Dim bar As New Windows.Forms.FlowLayoutPanel With {.Dock = Windows.Forms.DockStyle.Fill}
             Controls.Add(bar)
@@ -85,7 +85,7 @@ Public Module OutlookHost
         End Sub
 
         Protected Overrides Sub OnFormClosed(ByVal e As Windows.Forms.FormClosedEventArgs)
-            addIn.Shutdown()
+            AddIn.Shutdown()
             MyBase.OnFormClosed(e)
         End Sub
     End Class
